@@ -548,6 +548,7 @@ Public Class mFrmSK2146
             ' 日次.
             .gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm2_Chk = True
             .gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True
+            subCommand_処理()
             ' Blocks until the print-range form closes; all work runs from its events, after which
             ' this hidden host form closes.
             .ShowDialog()
