@@ -1,5 +1,6 @@
 #!/bin/bash
-# Builds everything and runs the tests: PostgreSQL with the schema, a display (Xvfb) for the forms.
+# Builds everything and runs the tests: PostgreSQL with the schema, a display (Xvfb) for the forms,
+# then xunit's console runner beside the tests, so the program finds INI\ in its startup folder.
 set -e
 cd "$(dirname "$0")/.."
 bash db/setup.sh
@@ -9,5 +10,10 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:77
   sleep 1
 fi
-export MONO_IOMAP=all
-dotnet test SK2146.slnx
+dotnet build SK2146.slnx -nologo -v q
+cd tests/SK2146.Tests/bin/Debug/net48
+set +e
+MONO_IOMAP=all mono xunit.console.exe SK2146.Tests.dll -noappdomain -noshadow -parallel none | tee /tmp/sk2146-tests.log
+rc=${PIPESTATUS[0]}
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' /tmp/sk2146-tests.log | tail -1 | while read t e f s; do echo "$((t-e-f-s)) passed, $((e+f)) failed, $s skipped"; done
+exit $rc

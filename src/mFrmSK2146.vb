@@ -385,6 +385,12 @@ Public Class mFrmSK2146
 
     Private Sub FrmSK2146_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i As Integer
+        ' Mono は Load 中の Close (画面定義エラー) を無効のフォームで無視し、Shown も起こす
+        If gudt項目Data(0).mstrMemo1 Is Nothing Then
+            Me.Enabled = True
+            Me.Close()
+            Exit Sub
+        End If
         With gFrmプリント範囲
 
             AddHandler .Frmプリント範囲_Out, AddressOf gFrmプリント範囲_Out
@@ -552,6 +558,7 @@ Public Class mFrmSK2146
             ' Blocks until the print-range form closes; all work runs from its events, after which
             ' this hidden host form closes.
             .ShowDialog()
+            Me.Enabled = True   '無効のままでは Mono で閉じられない
             Me.Close()
         End With
     End Sub

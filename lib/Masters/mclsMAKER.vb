@@ -1,0 +1,27 @@
+Namespace clsMAKER
+
+    ''' <summary>Maker (ブランド) master look-up by company and code.</summary>
+    Public Class mclsMAKER
+        Public mcnnMate As OracleConnection
+        Public mobjcommDB As clsCommDB.mclsCommDB
+        Public mintKaisya As Integer
+        Public mintCd As Integer
+        Public mstrMaker_Name As String
+
+        ''' <summary>True and mstrMaker_Name set when found; False and an empty name when not.</summary>
+        Public Function fncMaker_Check() As Boolean
+            Dim cmd As New OracleCommand("SELECT nm FROM ms_maker WHERE kaisya = :kaisya AND cd = :cd", mcnnMate)
+            Dim objNm As Object
+            cmd.Parameters.AddWithValue(":kaisya", mintKaisya)
+            cmd.Parameters.AddWithValue(":cd", mintCd)
+            objNm = cmd.ExecuteScalar()
+            If objNm Is Nothing OrElse IsDBNull(objNm) Then
+                mstrMaker_Name = ""
+                Return False
+            End If
+            mstrMaker_Name = objNm.ToString
+            Return True
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,132 @@
+Imports System.Reflection
+Imports Frmプリント範囲
+Imports Frmプリント範囲.mFrmプリント範囲
+
+''' <summary>
+''' The print-range form without a database: laid out from a small definition (the private
+''' layout steps of its Load, masters left out), keys sent as the keyboard sends them.
+''' </summary>
+Public Class PrintRangeTests
+
+    Private ReadOnly mOut As New List(Of Integer)
+    Private ReadOnly mErr As New List(Of Boolean)
+
+    Private Function NewForm(Optional ByVal str処理店舗 As String = "99999") As mFrmプリント範囲
+        Dim f As New mFrmプリント範囲
+        f.gobjCommDB = New clsCommDB.mclsCommDB
+        f.gobjCommDB.Xml初期設定.Xml会社 = "1"
+        f.gobjCommDB.Xml初期設定.Xml処理店舗 = str処理店舗
+        Dim udt(23) As 項目
+        udt(1) = Item(1, 125, 1, 99999, 5, 1)    ' 店舗
+        udt(3) = Item(2, 175, 0, 88888888, 10, 0) ' 日付
+        udt(6) = Item(3, 225, 0, 9999, 4, 1)     ' 部門
+        f.gudt項目Data = udt
+        Dim chk(2) As チェックボックス項目
+        chk(1).mblnchkNm1_Chk = True              ' group switched off, options still set
+        f.gudtチェックボックス項目Data = chk
+        f.gudtラジオボックス項目Data = New チェックボックス項目(3) {}
+        For Each k In {1, 3, 5, 13}
+            f.Fkey(k) = True
+        Next
+        AddHandler f.Frmプリント範囲_Out, Sub(e)
+                                           mOut.Add(e)
+                                           mErr.Add(f.mblnERR_On)
+                                       End Sub
+        For Each s In {"sub項目_Layout", "subGroup_Layout"}
+            GetType(mFrmプリント範囲).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Next
+        Return f
+    End Function
+
+    Private Shared Function Item(ByVal intIndex As Integer, ByVal intY As Integer, ByVal lngFrom As Long, ByVal lngTo As Long,
+                                 ByVal intByte As Integer, ByVal intTo As Integer) As 項目
+        Return New 項目 With {.mstrName = "項目:", .mintFlag = 1, .mintPosX = 220, .mintPosY = intY, .mintIndex = intIndex,
+            .mintTabStop = 1, .mintToTxtFlag = intTo, .mlngInitFrom = lngFrom, .mlngInitTo = lngTo, .mintNnsMaxByte = intByte,
+            .mstrMemo1 = "案内"}
+    End Function
+
+    Private Shared Sub Press(ByVal f As Form, ByVal intKey As Integer)
+        Dim key As Keys = Keys.F1 + ((intKey - 1) Mod 12)
+        If intKey > 12 Then key = key Or Keys.Shift
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
+    End Sub
+
+    <Fact>
+    Public Sub StartingValuesAndBoxes()
+        Dim f = NewForm()
+        Assert.Equal("1", f.txt店舗From.Text)
+        Assert.Equal("99999", f.txt店舗To.Text)
+        Assert.Equal(Format(Today, "yyyy/MM/dd"), f.txt日付From.Text)
+        Assert.Same(f, f.txt部門To.Parent)
+        Assert.Null(f.txt日付To.Parent)           ' no To box without ToTxtFlag
+        Assert.Null(f.txtメーカーFrom.Parent)     ' item switched off
+        Assert.Equal(4, f.txt部門From.mintNnsMaxByte)
+        Assert.True(f.chk1_1.Checked)
+        Assert.False(f.chk1_2.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub GoodEntriesRaiseOutWithoutError()
+        Dim f = NewForm()
+        Press(f, 5)
+        Assert.Equal(New Integer() {5}, mOut.ToArray())
+        Assert.Equal(New Boolean() {False}, mErr.ToArray())
+    End Sub
+
+    <Theory>
+    <InlineData("", "0", "9999")>
+    <InlineData("2024/02/30", "0", "9999")>
+    <InlineData("2024/02/29", "x", "9999")>
+    <InlineData("2024/02/29", "50", "10")>
+    Public Sub WrongEntriesSetTheErrorFlag(ByVal strDate As String, ByVal strFrom As String, ByVal strTo As String)
+        Dim f = NewForm()
+        f.txt日付From.Text = strDate
+        f.txt部門From.Text = strFrom
+        f.txt部門To.Text = strTo
+        Press(f, 5)
+        Assert.Equal(New Integer() {5}, mOut.ToArray())
+        Assert.Equal(New Boolean() {True}, mErr.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DateIsWrittenBackAsYearMonthDay()
+        Dim f = NewForm()
+        f.txt日付From.Text = "20240229"
+        Press(f, 5)
+        Assert.Equal(New Boolean() {False}, mErr.ToArray())
+        Assert.Equal("2024/02/29", f.txt日付From.Text)
+    End Sub
+
+    <Fact>
+    Public Sub KeysSwitchedOffDoNothing()
+        Dim f = NewForm()
+        Press(f, 6)
+        Press(f, 8)
+        Assert.Empty(mOut)
+    End Sub
+
+    <Fact>
+    Public Sub F3PutsEntriesBack()
+        Dim f = NewForm()
+        f.txt店舗From.Text = "5"
+        f.txt日付From.Text = ""
+        f.chk1_1.Checked = False
+        Press(f, 3)
+        Assert.Equal("1", f.txt店舗From.Text)
+        Assert.Equal(Format(Today, "yyyy/MM/dd"), f.txt日付From.Text)
+        Assert.True(f.chk1_1.Checked)
+        Assert.Empty(mOut)
+    End Sub
+
+    <Fact>
+    Public Sub SingleStoreFixesTheStore()
+        Dim f = NewForm("12")
+        Assert.Equal("12", f.txt店舗From.Text)
+        Assert.False(f.txt店舗From.Enabled)
+        Assert.Null(f.txt店舗To.Parent)
+        f.txt店舗From.Text = ""                   ' a disabled box is not checked
+        Press(f, 5)
+        Assert.Equal(New Boolean() {False}, mErr.ToArray())
+    End Sub
+
+End Class
