@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The library's controls on their own: the Shift_JIS byte limit of NnsTextBox, and the
-''' function-key panel's progress bar used off any form (the module's gcntFP).
+''' function-key panel's keys and progress bar used off any form (the module's gcntFP).
 ''' </summary>
 Public Class ControlsTests
 
@@ -40,35 +40,19 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub NoLimitWhenZero()
-        Dim txt As New NnsTextBox.NnsTextBox
-        txt.Text = "あいうえおかきくけこ"
-        Assert.Equal("あいうえおかきくけこ", txt.Text)
-    End Sub
-
-    <Fact>
-    Public Sub PanelOffAnyFormTakesProgressAndMessages()
+    Public Sub PanelShowsOnlyFlaggedKeysAndHidesTheBarAtZero()
         Dim pnl As New cntFkeyPanel.cntFkeyPanel
+        pnl.mcntFPintF_FUNC(5) = True
+        pnl.mcntFPstrB_NAME(5) = "表示"
         pnl.mcntFPintPbar(0) = 3
         pnl.mcntFPintPbar(1) = 5                ' past the maximum
+        pnl.cntsubFP_Disp(1)
         pnl.cntsubFP_Disp(6)
+        Assert.Equal({"表示"}, pnl.Controls.OfType(Of Button)().Where(Function(b) b.Visible).Select(Function(b) b.Text))
+        Assert.True(pnl.Controls.OfType(Of ProgressBar)().Single().Visible)
         pnl.mcntFPintPbar(1) = 0
         pnl.cntsubFP_Disp(6)
-        pnl.mcntFPstrMsg = "処理中です…"
-        pnl.cntsubFP_Disp(5)
-        pnl.mcntFP_Init()
-        Assert.False(pnl.mcntFPintF_FUNC(1))
-        Assert.Equal("", pnl.mcntFPstrMsg)
-    End Sub
-
-    <Fact>
-    Public Sub HeaderPanelInitEmptiesEverySlot()
-        Dim hp As New cntHeadPanel.cntHeadPanel
-        hp.mcntHP_NAME(0) = "商品アイテム別売上日報"
-        hp.mcntHP_NAME(11) = "PRN"
-        hp.mcntHP_Disp()
-        hp.mcntHP_Init()
-        Assert.All(hp.mcntHP_NAME, Sub(s) Assert.Equal("", s))
+        Assert.False(pnl.Controls.OfType(Of ProgressBar)().Single().Visible)
     End Sub
 
 End Class

@@ -54,6 +54,7 @@ Public Class JobTests
             End Sub)
         Assert.Equal("SK2146商品アイテム別売上日報|商品アイテム別売上日報|NNS_MATE|Ver 1.00|00001|True|" & Today.ToString("yyyy/MM/dd") & "|False|True|True|False", strSeen)
         Assert.True(IO.File.Exists(ProgramRun.DefinitionFile))
+        Assert.Equal({4, 31}, {gint期首, gint締日})
     End Sub
 
     <Fact>
@@ -198,6 +199,78 @@ Public Class JobTests
                                          gFncﾒｰｶｰ名称取得(200), gFncﾒｰｶｰ名称取得(1), gFnc商品名称取得(99999, 4900000000028), gFnc商品名称取得(1, 1)))
         Dim m = Settings.Msg(87)
         Assert.Equal(String.Join("|", "駅前店", m, "シャツ", m, "ブランドＢ", m, "パンツＢ", m), strSeen)
+    End Sub
+
+    ''' <summary>Report lines with runs of spaces made one, for comparing.</summary>
+    Private Shared Function Lines(ByVal strText As String) As String()
+        Return strText.Split(ChrW(10), ChrW(12)).Select(Function(l) Text.RegularExpressions.Regex.Replace(l.Trim(), " +", " ")).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub F5_PreviewsTheDayGroupedWithRatesFromTotals()
+        Dim r = Run(Sub(f)
+                        Day(f)
+                        ProgramRun.Press(f, 5)
+                    End Sub)
+        Dim strLines = Lines(r.Preview)
+        Assert.Contains(strLines, Function(l) l.Contains("対象日付: 2030/10/15"))
+        Assert.Equal({"【店舗】 1 本店", "【アイテム】 10 シャツ",
+                      "4900000000011 シャツＡ シャツ ブランドＡ H-01 Ｍ レッド 1 1,200 1,000 500 50 10",
+                      "4900000000011 シャツＡ シャツ ブランドＡ H-01 Ｍ レッド 3 3,600 3,000 2,700 10 10",
+                      "＊アイテム計＊ 4 4,800 4,000 3,200 20", "【アイテム】 20 パンツ",
+                      "4900000000028 パンツＢ パンツ ブランドＢ H-01 Ｍ レッド 0 0 0 0",
+                      "＊アイテム計＊ 0 0 0 0", "＊＊店舗計＊＊ 4 4,800 4,000 3,200 20"},
+                     strLines.SkipWhile(Function(l) l <> "【店舗】 1 本店").Where(Function(l) Not l.StartsWith("---")).Take(9).ToArray())
+        Assert.Contains("＊＊店舗計＊＊ 3 3,200 2,600 1,300 50", strLines)
+        Assert.Contains("＊＊店舗計＊＊ 1 1,000 1,000 400 60", strLines)
+        Assert.DoesNotContain(strLines, Function(l) l.Contains("5,000"))
+    End Sub
+
+    <Fact>
+    Public Sub F6_PrintsOnTheDefaultPrinter()
+        Dim strMsg As String = ""
+        Environment.SetEnvironmentVariable("PRINTER_SPOOL", mstrTemp)
+        Run(Sub(f)
+                Day(f)
+                ProgramRun.Press(f, 6)
+                strMsg = f.CntFP.mcntFPstrMsg
+            End Sub)
+        Assert.Equal(Settings.Msg(25), strMsg)
+        Assert.Contains("＊＊店舗計＊＊ 3 3,200 2,600 1,300 50", Lines(IO.File.ReadAllText(IO.Path.Combine(mstrTemp, "Default.txt"))))
+    End Sub
+
+    <Fact>
+    Public Sub ShiftF5_SetsThePrinter_F6UsesIt_KeptOnRestart()
+        Dim strSlot As String = ""
+        Environment.SetEnvironmentVariable("PRINTER_SPOOL", mstrTemp)
+        Dim r As New ProgramRun With {.Printer = "P1"}
+        r.Steps.Enqueue(Sub(f) ProgramRun.Press(f, 17))
+        r.Steps.Enqueue(Sub(f)
+                            Day(f)
+                            ProgramRun.Press(f, 6)
+                        End Sub)
+        r.Run()
+        Run(Sub(f) strSlot = f.CntHP.mcntHP_NAME(11))
+        Assert.Equal("P1", Settings.Field(ProgramRun.DefinitionFile, "Xmlプリンター"))
+        Assert.Equal("P1", strSlot)
+        Assert.True(IO.File.Exists(IO.Path.Combine(mstrTemp, "P1.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub F7_CancelShowsMessage21_SaveWritesThePdf()
+        Dim strMsg(1) As String
+        Dim r As New ProgramRun
+        r.Steps.Enqueue(Sub(f)
+                            Day(f)
+                            ProgramRun.Press(f, 7)
+                            strMsg(0) = f.CntFP.mcntFPstrMsg
+                            r.SaveAs = IO.Path.Combine(mstrTemp, "out.PDF")
+                            ProgramRun.Press(f, 7)
+                            strMsg(1) = f.CntFP.mcntFPstrMsg
+                        End Sub)
+        r.Run()
+        Assert.Equal({Settings.Msg(21), Settings.Msg(29)}, strMsg)
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(r.SaveAs))
     End Sub
 
 End Class

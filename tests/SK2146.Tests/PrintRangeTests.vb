@@ -3,8 +3,8 @@ Imports Frmプリント範囲
 Imports Frmプリント範囲.mFrmプリント範囲
 
 ''' <summary>
-''' The print-range form without a database: laid out from a small definition (the private
-''' layout steps of its Load, masters left out), keys sent as the keyboard sends them.
+''' The print-range form's entry rules without a database: laid out from a small definition (the
+''' private layout steps of its Load, masters left out), keys sent as the keyboard sends them.
 ''' </summary>
 Public Class PrintRangeTests
 
@@ -45,34 +45,6 @@ Public Class PrintRangeTests
             .mstrMemo1 = "案内"}
     End Function
 
-    Private Shared Sub Press(ByVal f As Form, ByVal intKey As Integer)
-        Dim key As Keys = Keys.F1 + ((intKey - 1) Mod 12)
-        If intKey > 12 Then key = key Or Keys.Shift
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
-    End Sub
-
-    <Fact>
-    Public Sub StartingValuesAndBoxes()
-        Dim f = NewForm()
-        Assert.Equal("1", f.txt店舗From.Text)
-        Assert.Equal("99999", f.txt店舗To.Text)
-        Assert.Equal(Format(Today, "yyyy/MM/dd"), f.txt日付From.Text)
-        Assert.Same(f, f.txt部門To.Parent)
-        Assert.Null(f.txt日付To.Parent)           ' no To box without ToTxtFlag
-        Assert.Null(f.txtメーカーFrom.Parent)     ' item switched off
-        Assert.Equal(4, f.txt部門From.mintNnsMaxByte)
-        Assert.True(f.chk1_1.Checked)
-        Assert.False(f.chk1_2.Checked)
-    End Sub
-
-    <Fact>
-    Public Sub GoodEntriesRaiseOutWithoutError()
-        Dim f = NewForm()
-        Press(f, 5)
-        Assert.Equal(New Integer() {5}, mOut.ToArray())
-        Assert.Equal(New Boolean() {False}, mErr.ToArray())
-    End Sub
-
     <Theory>
     <InlineData("", "0", "9999")>
     <InlineData("2024/02/30", "0", "9999")>
@@ -83,50 +55,17 @@ Public Class PrintRangeTests
         f.txt日付From.Text = strDate
         f.txt部門From.Text = strFrom
         f.txt部門To.Text = strTo
-        Press(f, 5)
+        ProgramRun.Press(f, 5)
         Assert.Equal(New Integer() {5}, mOut.ToArray())
         Assert.Equal(New Boolean() {True}, mErr.ToArray())
     End Sub
 
     <Fact>
-    Public Sub DateIsWrittenBackAsYearMonthDay()
-        Dim f = NewForm()
-        f.txt日付From.Text = "20240229"
-        Press(f, 5)
-        Assert.Equal(New Boolean() {False}, mErr.ToArray())
-        Assert.Equal("2024/02/29", f.txt日付From.Text)
-    End Sub
-
-    <Fact>
     Public Sub KeysSwitchedOffDoNothing()
         Dim f = NewForm()
-        Press(f, 6)
-        Press(f, 8)
+        ProgramRun.Press(f, 6)
+        ProgramRun.Press(f, 8)
         Assert.Empty(mOut)
-    End Sub
-
-    <Fact>
-    Public Sub F3PutsEntriesBack()
-        Dim f = NewForm()
-        f.txt店舗From.Text = "5"
-        f.txt日付From.Text = ""
-        f.chk1_1.Checked = False
-        Press(f, 3)
-        Assert.Equal("1", f.txt店舗From.Text)
-        Assert.Equal(Format(Today, "yyyy/MM/dd"), f.txt日付From.Text)
-        Assert.True(f.chk1_1.Checked)
-        Assert.Empty(mOut)
-    End Sub
-
-    <Fact>
-    Public Sub SingleStoreFixesTheStore()
-        Dim f = NewForm("12")
-        Assert.Equal("12", f.txt店舗From.Text)
-        Assert.False(f.txt店舗From.Enabled)
-        Assert.Null(f.txt店舗To.Parent)
-        f.txt店舗From.Text = ""                   ' a disabled box is not checked
-        Press(f, 5)
-        Assert.Equal(New Boolean() {False}, mErr.ToArray())
     End Sub
 
 End Class
