@@ -105,10 +105,6 @@ Namespace System.Data.OracleClient
         Public Sub AddWithValue(ByVal name As String, ByVal value As Object)
             mCommand.Parameters.AddWithValue(name.TrimStart(":"c), If(value, DBNull.Value))
         End Sub
-
-        Public Sub Clear()
-            mCommand.Parameters.Clear()
-        End Sub
     End Class
 
     Public Class OracleDataAdapter
