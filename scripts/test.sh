@@ -13,7 +13,7 @@ fi
 dotnet build SK2146.slnx -nologo -v q
 cd tests/SK2146.Tests/bin/Debug/net48
 set +e
-MONO_IOMAP=all mono xunit.console.exe SK2146.Tests.dll -noappdomain -noshadow -parallel none | tee /tmp/sk2146-tests.log
+MONO_IOMAP=all timeout 1200 mono xunit.console.exe SK2146.Tests.dll -noappdomain -noshadow -parallel none | tee /tmp/sk2146-tests.log
 rc=${PIPESTATUS[0]}
 sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' /tmp/sk2146-tests.log | tail -1 | while read t e f s; do echo "$((t-e-f-s)) passed, $((e+f)) failed, $s skipped"; done
 exit $rc

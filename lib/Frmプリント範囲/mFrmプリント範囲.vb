@@ -421,14 +421,12 @@ Namespace Frmプリント範囲
             Return True
         End Function
 
-        ''' <summary>One box: a whole number, or for the date item a real date (written back as yyyy/MM/dd).</summary>
+        ''' <summary>One box: a whole number, or for the date item a real date as yyyy/MM/dd.</summary>
         Private Function fnc値チェック(ByVal intI As Integer, ByVal txt As NnsTextBox.NnsTextBox) As Boolean
             Dim strText As String = txt.Text.Trim
             If intI = C_日付 Then
                 Dim dat As Date
-                If Date.TryParseExact(strText, New String() {"yyyy/MM/dd", "yyyy/M/d", "yyyyMMdd"},
-                                      Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dat) Then
-                    txt.Text = Format(dat, "yyyy/MM/dd")
+                If Date.TryParseExact(strText, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dat) Then
                     Return True
                 End If
             Else

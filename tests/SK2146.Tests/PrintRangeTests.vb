@@ -7,12 +7,15 @@ Imports Frmプリント範囲.mFrmプリント範囲
 ''' private layout steps of its Load, masters left out), keys sent as the keyboard sends them.
 ''' </summary>
 Public Class PrintRangeTests
+    Implements IDisposable
 
     Private ReadOnly mOut As New List(Of Integer)
     Private ReadOnly mErr As New List(Of Boolean)
+    Private mForm As mFrmプリント範囲
 
     Private Function NewForm(Optional ByVal str処理店舗 As String = "99999") As mFrmプリント範囲
         Dim f As New mFrmプリント範囲
+        mForm = f
         f.gobjCommDB = New clsCommDB.mclsCommDB
         f.gobjCommDB.Xml初期設定.Xml会社 = "1"
         f.gobjCommDB.Xml初期設定.Xml処理店舗 = str処理店舗
@@ -66,6 +69,10 @@ Public Class PrintRangeTests
         ProgramRun.Press(f, 6)
         ProgramRun.Press(f, 8)
         Assert.Empty(mOut)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mForm?.Dispose()
     End Sub
 
 End Class

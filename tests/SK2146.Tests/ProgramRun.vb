@@ -34,6 +34,7 @@ Friend Class ProgramRun
     Private mblnStep As Boolean
     Private mblnTimeout As Boolean
     Private mError As Exception
+    Private ReadOnly mSeen As New List(Of Form)
     Private ReadOnly mWatch As Stopwatch = Stopwatch.StartNew()
     Private mblnEnd As Boolean
 
@@ -60,11 +61,13 @@ Friend Class ProgramRun
         Dim tmr As New Timer With {.Interval = 150}
         AddHandler tmr.Tick, AddressOf Tick
         tmr.Start()
+        Dim owners As Form() = {gFrmモニター明細, gFrmプリント範囲, New mFrmSK2146}
         Try
-            Application.Run(New mFrmSK2146)
+            Application.Run(owners(2))
         Finally
             tmr.Stop()
-            For Each f In Application.OpenForms.Cast(Of Form)().ToArray()
+            ' Dialogs first, then their owners: a form left to the finalizer may outlive its owner's font.
+            For Each f In mSeen.AsEnumerable().Reverse().Except(owners).Concat(owners).ToArray()
                 f.Dispose()
             Next
         End Try
@@ -90,6 +93,7 @@ Friend Class ProgramRun
 
     Private Sub Answer()
         Dim frms = Application.OpenForms.Cast(Of Form)().ToArray()
+        mSeen.AddRange(frms.Except(mSeen).Where(Function(f) f.GetType().Name <> "MessageBoxForm"))
         If mWatch.Elapsed.TotalSeconds > 60 Then
             mblnTimeout = True
             Application.ExitThread()
