@@ -10,17 +10,7 @@ Namespace clsBUMON
 
         ''' <summary>True and mstrBumon_Name set when found; False and an empty name when not.</summary>
         Public Function fncBumon_Check() As Boolean
-            Dim cmd As New OracleCommand("SELECT nm FROM ms_bumon WHERE kaisya = :kaisya AND cd = :cd", mcnnMate)
-            Dim objNm As Object
-            cmd.Parameters.AddWithValue(":kaisya", mintKaisya)
-            cmd.Parameters.AddWithValue(":cd", mintCd)
-            objNm = cmd.ExecuteScalar()
-            If objNm Is Nothing OrElse IsDBNull(objNm) Then
-                mstrBumon_Name = ""
-                Return False
-            End If
-            mstrBumon_Name = objNm.ToString
-            Return True
+            Return fnc名称取得(mcnnMate, "SELECT nm FROM ms_bumon WHERE kaisya = :kaisya AND cd = :cd", mstrBumon_Name, ":kaisya", mintKaisya, ":cd", mintCd)
         End Function
     End Class
 

@@ -11,18 +11,7 @@ Namespace clsSNAME
 
         ''' <summary>True and mstrSname_Name set when found; False and an empty name when not.</summary>
         Public Function fncSname_Check() As Boolean
-            Dim cmd As New OracleCommand("SELECT nm FROM ms_sname WHERE kaisya = :kaisya AND main = :main AND sub = :sub", mcnnMate)
-            Dim objNm As Object
-            cmd.Parameters.AddWithValue(":kaisya", mintKaisya)
-            cmd.Parameters.AddWithValue(":main", mintMain)
-            cmd.Parameters.AddWithValue(":sub", mlngSub)
-            objNm = cmd.ExecuteScalar()
-            If objNm Is Nothing OrElse IsDBNull(objNm) Then
-                mstrSname_Name = ""
-                Return False
-            End If
-            mstrSname_Name = objNm.ToString
-            Return True
+            Return fnc名称取得(mcnnMate, "SELECT nm FROM ms_sname WHERE kaisya = :kaisya AND main = :main AND sub = :sub", mstrSname_Name, ":kaisya", mintKaisya, ":main", mintMain, ":sub", mlngSub)
         End Function
     End Class
 

@@ -10,17 +10,7 @@ Namespace clsTANTO
 
         ''' <summary>True and mstrTanto_Name set when found; False and an empty name when not.</summary>
         Public Function fncTanto_Check() As Boolean
-            Dim cmd As New OracleCommand("SELECT nm FROM ms_tanto WHERE kaisya = :kaisya AND cd = :cd", mcnnMate)
-            Dim objNm As Object
-            cmd.Parameters.AddWithValue(":kaisya", mintKaisya)
-            cmd.Parameters.AddWithValue(":cd", mlngCd)
-            objNm = cmd.ExecuteScalar()
-            If objNm Is Nothing OrElse IsDBNull(objNm) Then
-                mstrTanto_Name = ""
-                Return False
-            End If
-            mstrTanto_Name = objNm.ToString
-            Return True
+            Return fnc名称取得(mcnnMate, "SELECT nm FROM ms_tanto WHERE kaisya = :kaisya AND cd = :cd", mstrTanto_Name, ":kaisya", mintKaisya, ":cd", mlngCd)
         End Function
     End Class
 

@@ -10,17 +10,7 @@ Namespace clsTENPO
 
         ''' <summary>True and mstrTENPO_Name set when found; False and an empty name when not.</summary>
         Public Function fncTENPO_Check() As Boolean
-            Dim cmd As New OracleCommand("SELECT nm FROM ms_tenpo WHERE kaisya = :kaisya AND cd = :cd", mcnnMate)
-            Dim objNm As Object
-            cmd.Parameters.AddWithValue(":kaisya", mintKAISYA)
-            cmd.Parameters.AddWithValue(":cd", mintCD)
-            objNm = cmd.ExecuteScalar()
-            If objNm Is Nothing OrElse IsDBNull(objNm) Then
-                mstrTENPO_Name = ""
-                Return False
-            End If
-            mstrTENPO_Name = objNm.ToString
-            Return True
+            Return fnc名称取得(mcnnMate, "SELECT nm FROM ms_tenpo WHERE kaisya = :kaisya AND cd = :cd", mstrTENPO_Name, ":kaisya", mintKAISYA, ":cd", mintCD)
         End Function
     End Class
 

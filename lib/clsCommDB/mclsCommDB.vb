@@ -61,6 +61,9 @@ Namespace clsCommDB
         Public mstrCSV_Write_File_Name As String
         Public mintCSV_Write_Status As Integer
 
+        Private Shared ReadOnly Shift_JIS As Encoding = Encoding.GetEncoding("shift_jis")
+        Private Shared ReadOnly mobjSerializer As New XmlSerializer(GetType(XmlIni))
+
         ''' <summary>Settings file (Shift_JIS) under mstrPATH.</summary>
         Private ReadOnly Property mstrIniFile() As String
             Get
@@ -70,10 +73,9 @@ Namespace clsCommDB
 
         ''' <summary>Reads the settings file into Xml初期設定; False when it is missing or unreadable.</summary>
         Public Function pfc共通開始() As Boolean
-            Dim objSerializer As New XmlSerializer(GetType(XmlIni))
             Try
-                Using rdr As New StreamReader(mstrIniFile, Encoding.GetEncoding("shift_jis"))
-                    Xml初期設定 = CType(objSerializer.Deserialize(rdr), XmlIni)
+                Using rdr As New StreamReader(mstrIniFile, Shift_JIS)
+                    Xml初期設定 = CType(mobjSerializer.Deserialize(rdr), XmlIni)
                 End Using
                 Return True
             Catch ex As Exception
@@ -83,9 +85,8 @@ Namespace clsCommDB
 
         ''' <summary>Writes Xml初期設定 back to the settings file.</summary>
         Public Sub psb共通終了()
-            Dim objSerializer As New XmlSerializer(GetType(XmlIni))
-            Using wtr As New StreamWriter(mstrIniFile, False, Encoding.GetEncoding("shift_jis"))
-                objSerializer.Serialize(wtr, Xml初期設定)
+            Using wtr As New StreamWriter(mstrIniFile, False, Shift_JIS)
+                mobjSerializer.Serialize(wtr, Xml初期設定)
             End Using
         End Sub
 
@@ -172,7 +173,7 @@ Namespace clsCommDB
         ''' </summary>
         Public Function pfcCSV_Write_Item(ByVal strPGMID As String, ByVal blnAppend As Boolean, ByVal strText As String) As Boolean
             Try
-                Using wtr As New StreamWriter(mstrCSV_Write_File_Name, blnAppend, Encoding.GetEncoding("shift_jis"))
+                Using wtr As New StreamWriter(mstrCSV_Write_File_Name, blnAppend, Shift_JIS)
                     wtr.Write(strText.TrimEnd(ControlChars.Cr, ControlChars.Lf) & ControlChars.CrLf)
                 End Using
                 Return True
