@@ -23,20 +23,13 @@ Public Class JobTests
     ''' <summary>Runs the program with the steps; each step acts on the print-range form.</summary>
     Private Shared Function Run(ByVal ParamArray acts() As Action(Of mFrmプリント範囲)) As ProgramRun
         Dim r As New ProgramRun
-        For Each a In acts
-            r.Steps.Enqueue(a)
-        Next
-        r.Run()
+        r.Run(acts)
         Return r
     End Function
 
-    Private Function Csv(ByVal r As ProgramRun, ByVal ParamArray acts() As Action(Of mFrmプリント範囲)) As String()
-        r.SaveAs = IO.Path.Combine(mstrTemp, "out.csv")
-        For Each a In acts
-            r.Steps.Enqueue(a)
-        Next
-        r.Steps.Enqueue(Sub(f) ProgramRun.Press(f, 8))
-        r.Run()
+    Private Function Csv(ByVal ParamArray acts() As Action(Of mFrmプリント範囲)) As String()
+        Dim r As New ProgramRun With {.SaveAs = IO.Path.Combine(mstrTemp, "out.csv")}
+        r.Run(acts.Concat({Sub(f As mFrmプリント範囲) ProgramRun.Press(f, 8)}).ToArray())
         Return IO.File.ReadAllLines(r.SaveAs, Text.Encoding.GetEncoding("Shift_JIS")).Where(Function(l) l <> "").ToArray()
     End Function
 
@@ -69,7 +62,7 @@ Public Class JobTests
         Dim strLines() As String = Nothing
         Settings.WithField(ProgramRun.SettingsFile, "XmlCSV_WRITE_PATHLast", "/tmp",
             Sub()
-                strLines = Csv(New ProgramRun, Sub(f) Day(f))
+                strLines = Csv(Sub(f) Day(f))
                 Assert.Equal(mstrTemp, Settings.Field(ProgramRun.SettingsFile, "XmlCSV_WRITE_PATHLast"))
             End Sub)
         Assert.Equal({"商品アイテム別売上日報(SK2146)",
@@ -86,7 +79,7 @@ Public Class JobTests
     Public Sub F8_WithoutCostDisplay_DropsCostAndMarginColumns_StoreAndItemRange()
         Dim strLines() As String = Nothing
         Settings.WithField(ProgramRun.SettingsFile, "Xml下代表示", "0",
-            Sub() strLines = Csv(New ProgramRun, Sub(f)
+            Sub() strLines = Csv(Sub(f)
                                                      Day(f)
                                                      f.txt店舗From.Text = "2" : f.txt店舗To.Text = "3"
                                                      f.txt部門From.Text = "20" : f.txt部門To.Text = "20"
@@ -183,7 +176,7 @@ Public Class JobTests
         Dim strSeen As String = ""
         Dim strLines() As String = Nothing
         Settings.WithField(ProgramRun.SettingsFile, "Xml処理店舗", "2",
-            Sub() strLines = Csv(New ProgramRun, Sub(f)
+            Sub() strLines = Csv(Sub(f)
                                                      strSeen = f.txt店舗From.Text & "|" & f.txt店舗From.Enabled & "|" & (f.txt店舗To.Parent IsNot Nothing)
                                                      Day(f)
                                                  End Sub))

@@ -42,7 +42,10 @@ Friend Class ProgramRun
     Public Shared ReadOnly SettingsFile As String = IO.Path.Combine(Folder, "INI", "NNS_MATE.xml")
     Public Shared ReadOnly DefinitionFile As String = IO.Path.Combine(Folder, "INI", "SK2146_商品アイテム別売上日報.xml")
 
-    Public Sub Run()
+    Public Sub Run(ByVal ParamArray acts() As Action(Of mFrmプリント範囲))
+        For Each a In acts
+            Steps.Enqueue(a)
+        Next
         ' FormClosed of the last run set these to Nothing; the module made them at start.
         gobjCommDB = New mclsCommDB
         gobjTenpo = New mclsTENPO
