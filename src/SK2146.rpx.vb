@@ -364,6 +364,7 @@ Public Class RptSK2146_Out
             B_txtDKEI.Visible = False
             B_txtRITU.Visible = False
             T_txtDKEI.Visible = False
+            T_txtRITU.Visible = False
 
         End If
 

@@ -217,6 +217,13 @@ Public Class JobTests
         Assert.Contains("＊＊店舗計＊＊ 3 3,200 2,600 1,300 50", strLines)
         Assert.Contains("＊＊店舗計＊＊ 1 1,000 1,000 400 60", strLines)
         Assert.DoesNotContain(strLines, Function(l) l.Contains("5,000"))
+        ' 下代表示 0: cost and rate columns hidden, the store totals' rate too
+        Settings.WithField(ProgramRun.SettingsFile, "Xml下代表示", "0",
+            Sub() r = Run(Sub(f)
+                              Day(f)
+                              ProgramRun.Press(f, 5)
+                          End Sub))
+        Assert.Contains("＊＊店舗計＊＊ 4 4,800 4,000", Lines(r.Preview))
     End Sub
 
     <Fact>
