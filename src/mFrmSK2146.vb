@@ -1618,6 +1618,7 @@ Public Class mFrmSK2146
                 Case C_F設定    '17
                     Dim FrmSK2146_設定 As New FrmSK2146_設定    '001 2009/02/16
                     FrmSK2146_設定.ShowDialog()                     '001 2009/02/16
+                    FrmSK2146_設定.Dispose()
                     FrmSK2146_設定 = Nothing                        '001 2009/02/16
                     .CntFP.cntsubFP_Disp(1)
                 Case C_F終了    '001 2008/12/16
@@ -1632,6 +1633,7 @@ Public Class mFrmSK2146
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 1
                             frmReportPrint.ShowDialog()
+                            frmReportPrint.Dispose()
                             frmReportPrint = Nothing
 
                         End If
@@ -1652,6 +1654,7 @@ Public Class mFrmSK2146
                             gFrmプリント範囲.CntFP.Refresh()                       '006 2010/03/02
                             gintPrintType = 2
                             frmReportPrint.ShowDialog()
+                            frmReportPrint.Dispose()
                             frmReportPrint = Nothing
                             '010 2019/01/24 ED
 
@@ -1682,6 +1685,7 @@ Public Class mFrmSK2146
                             If Rtn = 0 Then
                                 gintPrintType = 3
                                 frmReportPrint.ShowDialog()
+                                frmReportPrint.Dispose()
                                 frmReportPrint = Nothing
                             End If
                         Else
