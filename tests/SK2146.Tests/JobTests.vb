@@ -201,10 +201,11 @@ Public Class JobTests
 
     <Fact>
     Public Sub F5_PreviewsTheDayGroupedWithRatesFromTotals()
-        Dim r = Run(Sub(f)
-                        Day(f)
-                        ProgramRun.Press(f, 5)
-                    End Sub)
+        Dim preview As Action(Of mFrmプリント範囲) = Sub(f)
+                                                       Day(f)
+                                                       ProgramRun.Press(f, 5)
+                                                   End Sub
+        Dim r = Run(preview)
         Dim strLines = Lines(r.Preview)
         Assert.Contains(strLines, Function(l) l.Contains("対象日付: 2030/10/15"))
         Assert.Equal({"【店舗】 1 本店", "【アイテム】 10 シャツ",
@@ -219,10 +220,7 @@ Public Class JobTests
         Assert.DoesNotContain(strLines, Function(l) l.Contains("5,000"))
         ' 下代表示 0: cost and rate columns hidden, the store totals' rate too
         Settings.WithField(ProgramRun.SettingsFile, "Xml下代表示", "0",
-            Sub() r = Run(Sub(f)
-                              Day(f)
-                              ProgramRun.Press(f, 5)
-                          End Sub))
+            Sub() r = Run(preview))
         Assert.Contains("＊＊店舗計＊＊ 4 4,800 4,000", Lines(r.Preview))
     End Sub
 
