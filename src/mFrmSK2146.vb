@@ -517,9 +517,8 @@ Public Class mFrmSK2146
             .CntFP.mcntFPcolBColor(C_F設定) = Color.LightGray
             .CntFP.mcntFPcolFColor(C_F設定) = Color.Black
 
-            ' C_店舗 and C_クラスト here mean just 1 and 24: the function-key flags 1 to 24 are copied
-            ' from the panel.
-            For i = C_店舗 To C_クラスT
+            ' The function-key flags 1 to 24 are copied from the panel.
+            For i = 1 To 24
                 .Fkey(i) = .CntFP.mcntFPintF_FUNC(i)
             Next
 
@@ -868,16 +867,13 @@ Public Class mFrmSK2146
         gudtチェックボックス項目Data(Index).mintchkNm4_Y = strData(21)
         gudtチェックボックス項目Data(Index).mstrchkNm4 = strData(22)
         gudtチェックボックス項目Data(Index).mblnchkNm5Flag = strData(23)
-        ' From here the field index carries on from 24 to 30, written with C_クラスT, C_委託F, C_委託T,
-        ' C_レポートF, C_レポートT, C_レジF and C_レジT purely for their numeric values. Renumbering any of
-        ' those constants moves the fifth and sixth option fields.
-        gudtチェックボックス項目Data(Index).mintchkNm5_X = strData(C_クラスT)
-        gudtチェックボックス項目Data(Index).mintchkNm5_Y = strData(C_委託F)
-        gudtチェックボックス項目Data(Index).mstrchkNm5 = strData(C_委託T)
-        gudtチェックボックス項目Data(Index).mblnchkNm6Flag = strData(C_レポートF)      '001 2008/12/18
-        gudtチェックボックス項目Data(Index).mintchkNm6_X = strData(C_レポートT)        '001 2008/12/18
-        gudtチェックボックス項目Data(Index).mintchkNm6_Y = strData(C_レジF)            '001 2008/12/18
-        gudtチェックボックス項目Data(Index).mstrchkNm6 = strData(C_レジT)              '001 2008/12/18
+        gudtチェックボックス項目Data(Index).mintchkNm5_X = strData(24)
+        gudtチェックボックス項目Data(Index).mintchkNm5_Y = strData(25)
+        gudtチェックボックス項目Data(Index).mstrchkNm5 = strData(26)
+        gudtチェックボックス項目Data(Index).mblnchkNm6Flag = strData(27)      '001 2008/12/18
+        gudtチェックボックス項目Data(Index).mintchkNm6_X = strData(28)      '001 2008/12/18
+        gudtチェックボックス項目Data(Index).mintchkNm6_Y = strData(29)      '001 2008/12/18
+        gudtチェックボックス項目Data(Index).mstrchkNm6 = strData(30)      '001 2008/12/18
 
     End Sub
     '紐付け注意
@@ -908,15 +904,13 @@ Public Class mFrmSK2146
         gudtラジオボックス項目Data(Index).mintchkNm4_Y = strData(21)
         gudtラジオボックス項目Data(Index).mstrchkNm4 = strData(22)
         gudtラジオボックス項目Data(Index).mblnchkNm5Flag = strData(23)
-        ' Same numeric use of C_クラスT through C_レジT as in the checkbox parser: indexes 24 to 30 of
-        ' the split string.
-        gudtラジオボックス項目Data(Index).mintchkNm5_X = strData(C_クラスT)
-        gudtラジオボックス項目Data(Index).mintchkNm5_Y = strData(C_委託F)
-        gudtラジオボックス項目Data(Index).mstrchkNm5 = strData(C_委託T)
-        gudtラジオボックス項目Data(Index).mblnchkNm6Flag = strData(C_レポートF)      '001 2008/12/18
-        gudtラジオボックス項目Data(Index).mintchkNm6_X = strData(C_レポートT)        '001 2008/12/18
-        gudtラジオボックス項目Data(Index).mintchkNm6_Y = strData(C_レジF)            '001 2008/12/18
-        gudtラジオボックス項目Data(Index).mstrchkNm6 = strData(C_レジT)              '001 2008/12/18
+        gudtラジオボックス項目Data(Index).mintchkNm5_X = strData(24)
+        gudtラジオボックス項目Data(Index).mintchkNm5_Y = strData(25)
+        gudtラジオボックス項目Data(Index).mstrchkNm5 = strData(26)
+        gudtラジオボックス項目Data(Index).mblnchkNm6Flag = strData(27)      '001 2008/12/18
+        gudtラジオボックス項目Data(Index).mintchkNm6_X = strData(28)      '001 2008/12/18
+        gudtラジオボックス項目Data(Index).mintchkNm6_Y = strData(29)      '001 2008/12/18
+        gudtラジオボックス項目Data(Index).mstrchkNm6 = strData(30)      '001 2008/12/18
     End Sub
 
 
@@ -1011,15 +1005,15 @@ Public Class mFrmSK2146
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm21 = strData(21)
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm22 = strData(22)
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm23 = strData(23)
-        ' Header names 24 to 30 come from fields 24 to 30 through the same constants used only as
-        ' numbers, so each definition string needs at least 31 comma fields.
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm24 = strData(C_クラスT)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm25 = strData(C_委託F)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm26 = strData(C_委託T)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm27 = strData(C_レポートF)     '001 2008/12/18
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm28 = strData(C_レポートT)     '001 2008/12/18
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm29 = strData(C_レジF)         '001 2008/12/18
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm30 = strData(C_レジT)         '001 2008/12/18
+        ' Header names 24 to 30 come from fields 24 to 30, so each definition string needs at least
+        ' 31 comma fields.
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm27 = strData(27)      '001 2008/12/18
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm28 = strData(28)      '001 2008/12/18
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm29 = strData(29)      '001 2008/12/18
+        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm30 = strData(30)      '001 2008/12/18
     End Sub
 
     ''' <summary>
@@ -1032,8 +1026,7 @@ Public Class mFrmSK2146
         Dim intStatus As Integer
 
         With gobjCommDB
-            ' C_委託T passes only the message number 26 here; it does not refer to a column.
-            If .FncGET_MSG(C_委託T, C_委託T) = True Then
+            If .FncGET_MSG(26, 26) = True Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
         End With
@@ -1064,9 +1057,8 @@ Public Class mFrmSK2146
                 If fncCSV_Write_Item() = True Then
 
                     With gobjCommDB
-                        ' C_レポートF supplies message number 27, shown only when the header and every
-                        ' detail line were written.
-                        If .FncGET_MSG(C_レポートF, C_レポートF) = True Then
+                        ' Message 27 is shown only when the header and every detail line were written.
+                        If .FncGET_MSG(27, 27) = True Then
                             gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                         End If
                     End With
@@ -1644,9 +1636,8 @@ Public Class mFrmSK2146
                         If mdecRec_Cnt > 0 Then
                             '010 2019/01/24 ST
                             With gobjCommDB
-                                ' C_クラスT supplies message number 24 before the report form opens,
-                                ' and C_委託F supplies 25 once it closes.
-                                If .FncGET_MSG(C_クラスT, C_クラスT) = True Then
+                                ' Message 24 before the report form opens, 25 once it closes.
+                                If .FncGET_MSG(24, 24) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
@@ -1659,7 +1650,7 @@ Public Class mFrmSK2146
                             '010 2019/01/24 ED
 
                             With gobjCommDB
-                                If .FncGET_MSG(C_委託F, C_委託F) = True Then
+                                If .FncGET_MSG(25, 25) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
@@ -1672,9 +1663,8 @@ Public Class mFrmSK2146
                         subプリント実行処理()
                         If mdecRec_Cnt > 0 Then
                             With gobjCommDB
-                                ' C_レポートT supplies message number 28, shown before the PDF file
-                                ' dialog opens.
-                                If .FncGET_MSG(C_レポートT, C_レポートT) = True Then
+                                ' Message 28 is shown before the PDF file dialog opens.
+                                If .FncGET_MSG(28, 28) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
@@ -1926,9 +1916,8 @@ Public Class mFrmSK2146
 
         If intStatus = 0 Then  '成功
             With gobjCommDB
-                ' C_レジF supplies message number 29 on success. Status 2 shows message 23 here,
-                ' while the CSV path shows 22.
-                If .FncGET_MSG(C_レジF, C_レジF) = True Then '800 2014/07/02
+                ' Message 29 on success. Status 2 shows message 23 here, while the CSV path shows 22.
+                If .FncGET_MSG(29, 29) = True Then '800 2014/07/02
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
@@ -1985,8 +1974,8 @@ Public Class mFrmSK2146
             .CntFP.cntsubFP_Disp(6)     'プログレスバー表示
 
             With gobjCommDB
-                ' C_季節F supplies message number 37 at the start of a run.
-                If .FncGET_MSG(C_季節F, C_季節F) = True Then
+                ' Message 37 at the start of a run.
+                If .FncGET_MSG(37, 37) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
@@ -2005,9 +1994,7 @@ Public Class mFrmSK2146
                 'ヘッダー部パー定義クリア処理
                 .subPara_new()
                 .gintBaraType = 0        '単位（ヘッダー行、品上行、品番行、バラ行）
-                ' The table selector receives 34 through C_カラーT; the constant is used for its
-                ' value only.
-                .gintTABLE = C_カラーT        'テーブル選択
+                .gintTABLE = 34        'テーブル選択
 
                 .gblnGeT明細 = True                       '売上明細_TABLE
                 .gblnGet合計 = False                       '売上合計_TABLE
@@ -2039,11 +2026,9 @@ Public Class mFrmSK2146
                 .gPara取得M(16).blnGetFlag = True
                 .gPara取得M(18).blnGetFlag = True
                 .gPara取得M(23).blnGetFlag = True
-                ' C_レジT, C_品番T and C_カラーT switch on fetch flags 30, 32 and 34 by value, alongside
-                ' the literal indexes above.
-                .gPara取得M(C_レジT).blnGetFlag = True
-                .gPara取得M(C_品番T).blnGetFlag = True
-                .gPara取得M(C_カラーT).blnGetFlag = True
+                .gPara取得M(30).blnGetFlag = True
+                .gPara取得M(32).blnGetFlag = True
+                .gPara取得M(34).blnGetFlag = True
                 .gPara取得M(53).blnGetFlag = True   ' Get)   年月日   '
                 .gPara取得M(54).blnGetFlag = True   ' Get)   年月日   '
                 .gPara取得M(55).blnGetFlag = True   ' Get)   年月日   '
