@@ -378,7 +378,7 @@ Public Class mFrmSK2146
         '------------------------------------
         If gintIni処理店舗 <> 99999 Then
             ' Only in single-store mode; 99999 means all stores, as in sub集計明細_共通項目作成.
-            gFrmプリント範囲.gudt項目Data(1).mintToTxtFlag = 0
+            gFrmプリント範囲.gudt項目Data(C_店舗).mintToTxtFlag = 0
             gFrmプリント範囲.txt日付From.SelectAll()
         End If
     End Sub
@@ -570,7 +570,7 @@ Public Class mFrmSK2146
     ''' </summary>
     Private Sub subCommand_処理()
         With gFrmプリント範囲
-            Dim RBIndex As Integer = 2
+            Dim RBIndex As Integer = C_ラジオ2
             If .gudtラジオボックス項目Data(RBIndex).mintFlag = 1 Then   '001 2008/12/17
                 If gudtCommandData(1).mstrConnand = Nothing Then   '202 2010/08/24
                     .gudtラジオボックス項目Data(RBIndex).mblnchkNm6_Chk = True   '700 2014/06/12 ***
@@ -716,10 +716,6 @@ Public Class mFrmSK2146
 
     End Sub
 
-    ''' <summary>
-    ''' Row indexes here must stay equal to the C_ item constants (店舗 1 up to 年月日４ 23), since other
-    ''' code reaches gudt項目Data by those numbers.
-    ''' </summary>
     Private Sub subXml_to_項目Data()
         '---------------------------------------
         'value値セットデータをgudt項目Dataへセット
@@ -733,100 +729,100 @@ Public Class mFrmSK2146
         sub各項目定義変換処理(strData, 0)
         ' 店舗
         strData = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strData, 1)
+        sub各項目定義変換処理(strData, C_店舗)
         ' 年月
         strData = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strData, 2)
+        sub各項目定義変換処理(strData, C_年月)
         ' 日付
         strData = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strData, 3)
+        sub各項目定義変換処理(strData, C_日付)
         ' 大分類
         strData = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strData, 4)
+        sub各項目定義変換処理(strData, C_大分)
         ' 分類
         strData = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strData, 5)
+        sub各項目定義変換処理(strData, C_分類)
         ' 部門
         strData = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strData, 6)
+        sub各項目定義変換処理(strData, C_部門)
         ' 仕入先
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strData, 7)
+        sub各項目定義変換処理(strData, C_仕入先)
         ' メーカー
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strData, 8)
+        sub各項目定義変換処理(strData, C_メーカー)
         ' 商品
         strData = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strData, 9)
+        sub各項目定義変換処理(strData, C_商品)
         ' 得意先
         strData = Split(mXml画面定義.Xml得意先, ",")
-        sub各項目定義変換処理(strData, 10)
+        sub各項目定義変換処理(strData, C_得意先)
         ' 担当者
         strData = Split(mXml画面定義.Xml担当者, ",")
-        sub各項目定義変換処理(strData, 11)
+        sub各項目定義変換処理(strData, C_担当者)
         ' クラス
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strData, 12)
+        sub各項目定義変換処理(strData, C_クラス)
         ' 委託
         strData = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strData, 13)
+        sub各項目定義変換処理(strData, C_委託)
         ' レポート
         strData = Split(mXml画面定義.Xmlレポート, ",")
-        sub各項目定義変換処理(strData, 14)
+        sub各項目定義変換処理(strData, C_レポート)
         ' レジ
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strData, 15)
+        sub各項目定義変換処理(strData, C_レジ)
         ' 品番
         strData = Split(mXml画面定義.Xml品番, ",")
-        sub各項目定義変換処理(strData, 16)
+        sub各項目定義変換処理(strData, C_品番)
         ' カラー
         strData = Split(mXml画面定義.Xmlカラー, ",")
-        sub各項目定義変換処理(strData, 17)
+        sub各項目定義変換処理(strData, C_カラー)
         ' サイズ
         strData = Split(mXml画面定義.Xmlサイズ, ",")
-        sub各項目定義変換処理(strData, 18)
+        sub各項目定義変換処理(strData, C_サイズ)
         ' シーズン
         strData = Split(mXml画面定義.Xml季節, ",")
-        sub各項目定義変換処理(strData, 19)
+        sub各項目定義変換処理(strData, C_季節)
 
         ' 年月日  
         strData = Split(mXml画面定義.Xml年月日, ",")
-        sub各項目定義変換処理(strData, 20)
+        sub各項目定義変換処理(strData, C_年月日)
         ' 年月日  
         strData = Split(mXml画面定義.Xml年月日２, ",")
-        sub各項目定義変換処理(strData, 21)
+        sub各項目定義変換処理(strData, C_年月日２)
         ' 年月日  
         strData = Split(mXml画面定義.Xml年月日３, ",")
-        sub各項目定義変換処理(strData, 22)
+        sub各項目定義変換処理(strData, C_年月日３)
         ' 年月日  
         strData = Split(mXml画面定義.Xml年月日４, ",")
-        sub各項目定義変換処理(strData, 23)
+        sub各項目定義変換処理(strData, C_年月日４)
 
 
         ' チェックボックス
         strData = Split(mXml画面定義.Xmlチェック1, ",")
-        subチェックボックス定義変換処理(strData, 1)
+        subチェックボックス定義変換処理(strData, C_チェック1)
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strData, 2)
+        subチェックボックス定義変換処理(strData, C_チェック2)
 
         ' ラジオボックス
 
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        subラジオボックス定義変換処理(strData, 1)
+        subラジオボックス定義変換処理(strData, C_ラジオ1)
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strData, 2)
+        subラジオボックス定義変換処理(strData, C_ラジオ2)
         strData = Split(mXml画面定義.Xmlラジオ3, ",")
-        subラジオボックス定義変換処理(strData, 3)
+        subラジオボックス定義変換処理(strData, C_ラジオ3)
 
         '帳票ヘッダー項目
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 1)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 2)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 3)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 4)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         ' An empty printer name in the file leaves slot 11 of the header panel untouched in the
         ' Shown handler.
@@ -941,8 +937,8 @@ Public Class mFrmSK2146
             gudt項目Data(Index).mintToTxtFlag = 0
         End If
 
-        ' 16 is C_品番, whose limits stay text; every other row converts them to Long.
-        If intI = 16 Then
+        ' 品番's limits stay text; every other row converts them to Long.
+        If intI = C_品番 Then
             gudt項目Data(Index).mstrInitFrom = strData(13).Trim  '品番は文字列設定
             gudt項目Data(Index).mstrInitTo = strData(14).Trim
         Else
@@ -1752,7 +1748,7 @@ Public Class mFrmSK2146
         With gFrmモニター明細
             ' The store condition applies only when item 1 is switched on in the definition; with
             ' it off, neither the entered range nor the fixed store limits the fetch.
-            If gudt項目Data(1).mintFlag = 1 Then
+            If gudt項目Data(C_店舗).mintFlag = 1 Then
                 ' 99999 in 処理店舗 lets any store range be chosen; any other value fixes both ends to
                 ' that one store, whatever the boxes hold.
                 If gintIni処理店舗 = 99999 Then
@@ -1778,7 +1774,7 @@ Public Class mFrmSK2146
             .gPara基本(1).blnWhereFlag = True
 
             ' 大分類(コード指定)
-            If gudt項目Data(4).mintFlag = 1 Then
+            If gudt項目Data(C_大分).mintFlag = 1 Then
                 ' Only a range narrower than 0 to 9999 adds a 大分類 condition.
                 If CType(gFrmプリント範囲.txt大分類From.Text, Long) = 0 And CType(gFrmプリント範囲.txt大分類To.Text, Long) >= 9999 Then
                 Else
@@ -1789,7 +1785,7 @@ Public Class mFrmSK2146
             End If
 
             ' 分類(番号指定)
-            If gudt項目Data(5).mintFlag = 1 Then
+            If gudt項目Data(C_分類).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt分類From.Text, Long) = 0 And CType(gFrmプリント範囲.txt分類To.Text, Long) >= 9999 Then
                 Else
                     .gPara基本(5).blnWhereFlag = True
@@ -1798,7 +1794,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' アイテム(部門)(コード指定)
-            If gudt項目Data(6).mintFlag = 1 Then
+            If gudt項目Data(C_部門).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt部門From.Text, Long) = 0 And CType(gFrmプリント範囲.txt部門To.Text, Long) >= 9999 Then
                 Else
                     .gPara基本(6).blnWhereFlag = True
@@ -1807,7 +1803,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' 仕入先(コード指定)
-            If gudt項目Data(7).mintFlag = 1 Then
+            If gudt項目Data(C_仕入先).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt仕入先From.Text, Long) = 0 And CType(gFrmプリント範囲.txt仕入先To.Text, Long) >= 999999 Then
                 Else
                     .gPara基本(7).blnWhereFlag = True
@@ -1816,7 +1812,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' ブランド(メーカー)(コード指定)
-            If gudt項目Data(8).mintFlag = 1 Then
+            If gudt項目Data(C_メーカー).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txtメーカーFrom.Text, Long) = 0 And CType(gFrmプリント範囲.txtメーカーTo.Text, Long) >= 999999999 Then
                 Else
                     .gPara基本(8).blnWhereFlag = True
@@ -1825,7 +1821,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' クラスコード指定
-            If gudt項目Data(12).mintFlag = 1 Then
+            If gudt項目Data(C_クラス).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txtクラスFrom.Text, Long) = 0 And CType(gFrmプリント範囲.txtクラスTo.Text, Long) >= 9999 Then
                 Else
                     .gPara基本(9).blnWhereFlag = True
@@ -1834,7 +1830,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' 商品(コード指定)
-            If gudt項目Data(9).mintFlag = 1 Then
+            If gudt項目Data(C_商品).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt商品From.Text, Long) = 0 And CType(gFrmプリント範囲.txt商品To.Text, Long) >= 9999999999999 Then
                 Else
                     .gPara基本(10).blnWhereFlag = True
@@ -1843,7 +1839,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' 担当者(コード指定)
-            If gudt項目Data(11).mintFlag = 1 Then '担当者入力不可 2016/10/21
+            If gudt項目Data(C_担当者).mintFlag = 1 Then '担当者入力不可 2016/10/21
                 If CType(gFrmプリント範囲.txt担当者From.Text, Long) = 0 And CType(gFrmプリント範囲.txt担当者To.Text, Long) >= 9999999999999 Then
                 Else
                     .gPara基本(11).blnWhereFlag = True
@@ -1852,7 +1848,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' 得意先(コード指定)
-            If gudt項目Data(10).mintFlag = 1 Then
+            If gudt項目Data(C_得意先).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt得意先From.Text, Long) = 0 And CType(gFrmプリント範囲.txt得意先To.Text, Long) >= 9999999999999 Then
                 Else
                     .gPara基本(12).blnWhereFlag = True
@@ -1862,7 +1858,7 @@ Public Class mFrmSK2146
             End If
 
             ' 委託(コード指定)
-            If gudt項目Data(13).mintFlag = 1 Then
+            If gudt項目Data(C_委託).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txt委託From.Text, Long) = 0 And CType(gFrmプリント範囲.txt委託To.Text, Long) = 999999999 Then
                 Else
                     .gPara基本(19).blnWhereFlag = True
@@ -1872,7 +1868,7 @@ Public Class mFrmSK2146
             End If
 
             ' レポート(コード指定)
-            If gudt項目Data(14).mintFlag = 1 Then
+            If gudt項目Data(C_レポート).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txtレポートFrom.Text, Long) = 0 And CType(gFrmプリント範囲.txtレポートTo.Text, Long) >= 9999 Then
                 Else
                     .gPara基本(15).blnWhereFlag = True
@@ -1881,7 +1877,7 @@ Public Class mFrmSK2146
                 End If
             End If
             ' レジ(コード指定)
-            If gudt項目Data(15).mintFlag = 1 Then
+            If gudt項目Data(C_レジ).mintFlag = 1 Then
                 If CType(gFrmプリント範囲.txtレジFrom.Text, Long) = 0 And CType(gFrmプリント範囲.txtレジTo.Text, Long) >= 9999 Then
                 Else
                     .gPara基本(20).blnWhereFlag = True
