@@ -834,11 +834,9 @@ Public Class mFrmSK2146
 
     End Sub
     '紐付け注意
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal Index As Integer)
         ' Layout: flag, group name, X, Y, width, height from field 1, then six groups of flag, X,
         ' Y and label from field 7; the string needs at least 31 fields or indexing throws.
-        Dim Index As Integer
-        Index = intI
         'Dummy,0,プリント店舗       ,220,430,590,062,0,152,024,　　　　　　　　,000,388,024,　　　　　　　　,000,588,024,　　　　　　　,000,788,024,　　　　　　　　,000,588,024,　　　　　　　　,000,788,024,　　　　　　　　,
         gudtチェックボックス項目Data(Index).mintFlag = strData(1)
         gudtチェックボックス項目Data(Index).mstrGbxNm = strData(2)
@@ -873,10 +871,8 @@ Public Class mFrmSK2146
 
     End Sub
     '紐付け注意
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal Index As Integer)
         ' Same 31-field layout as the checkbox parser.
-        Dim Index As Integer
-        Index = intI
         gudtラジオボックス項目Data(Index).mintFlag = strData(1)
         gudtラジオボックス項目Data(Index).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(Index).mintLocationX = strData(3)
@@ -914,10 +910,7 @@ Public Class mFrmSK2146
     ''' Fields 1 to 18 map in the order shown in Xml名称; strings such as 0001 become numbers through
     ''' implicit conversion, so a non-numeric value in a numeric field throws.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-        Dim Index As Integer
-        Index = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal Index As Integer)
         gudt項目Data(Index).mstrName = strData(1)
         gudt項目Data(Index).mintFlag = strData(2)
         gudt項目Data(Index).mintKey = strData(3)
@@ -938,7 +931,7 @@ Public Class mFrmSK2146
         End If
 
         ' 品番's limits stay text; every other row converts them to Long.
-        If intI = C_品番 Then
+        If Index = C_品番 Then
             gudt項目Data(Index).mstrInitFrom = strData(13).Trim  '品番は文字列設定
             gudt項目Data(Index).mstrInitTo = strData(14).Trim
         Else
@@ -974,10 +967,7 @@ Public Class mFrmSK2146
     ''' <summary>
     ''' Copies header names 1 to 30; field 0 is the Dummy placeholder.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-        Dim Index As Integer
-        Index = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal Index As Integer)
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm2 = strData(2)
         gudt帳票ヘッダー項目Data(Index).mstrHeaderNm3 = strData(3)
@@ -1018,7 +1008,6 @@ Public Class mFrmSK2146
     ''' else shows message 20.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFile As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -1043,7 +1032,6 @@ Public Class mFrmSK2146
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFile = gobjCommDB.mstrCSV_Write_File_Name   'CSVファイル名
         intStatus = gobjCommDB.mintCSV_Write_Status    '状態
         ' ステイタス 0(成功） 1(ファイル指定無し） 2（クラス以外のエラー）
 
@@ -1125,7 +1113,6 @@ Public Class mFrmSK2146
     ''' カラー repeat theirs.
     ''' </summary>
     Private Function fncCSV_Write_Title() As Boolean
-        Dim MyDataRow As DataRow
         Dim strTitle As String = ""
         Dim i As Integer = C_ヘッダー1
 
@@ -1169,18 +1156,8 @@ Public Class mFrmSK2146
     Private Function fncCSV_Write_Item() As Boolean
 
         Dim MyDataRow As DataRow
-        Dim intColCont As Integer
         Dim intRowCont As Integer = 0
-        Dim intI As Integer
-        Dim intARI As Integer
-        Dim lngBumon As Long
-        Dim intSYOHN As Integer
-        Dim strUPD As String
         Dim intJi As Integer     '値Ｔｅｍｐ
-        Dim BumonRow As DataRow
-
-        intColCont = gdtbMain.Columns.Count
-        intRowCont = 0
 
         Dim objTENPO(0) As Object '店舗コード保存用
 
@@ -1207,7 +1184,7 @@ Public Class mFrmSK2146
             Dim strMeisai As String = ""
 
             '店舗コード
-            strMeisai = strMeisai & CType(CType(MyDataRow.Item("TENPO"), Integer), String) & ","
+            strMeisai = strMeisai & CType(MyDataRow.Item("TENPO"), Integer) & ","
 
             ' 店舗名称
             objTENPO(0) = CType(MyDataRow.Item("TENPO"), Integer)
@@ -1394,7 +1371,6 @@ Public Class mFrmSK2146
         Dim intI As Integer
         Dim intRec_Cnt As Integer
 
-        Dim TenpoRow As DataRow  '店舗行
         With gFrmモニター明細
             '【店舗テーブル】
             intRec_Cnt = .gdtbOutTableM.Rows.Count
@@ -1416,7 +1392,6 @@ Public Class mFrmSK2146
         Dim objBUMON(0) As Object '部門コード保存用
         Dim objMAKER(0) As Object 'メーカーコード保存用
 
-        Dim TenpoRow As DataRow '店舗コード保存用
         Dim BumonRow As DataRow '部門コード保存用
 
         '----------------------------------------------------
@@ -1894,7 +1869,6 @@ Public Class mFrmSK2146
     ''' was chosen.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFile As String
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"   '001 2008/12/09
@@ -1906,7 +1880,6 @@ Public Class mFrmSK2146
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFile = gobjCommDB.mstrCSV_Write_File_Name   'CSVファイル名
         intStatus = gobjCommDB.mintCSV_Write_Status    '状態
         ' ステイタス 0(成功） 1(ファイル指定無し） 2（クラス以外のエラー）
 
@@ -1953,9 +1926,6 @@ Public Class mFrmSK2146
         Dim dtbSort1 As DataTable
         Dim dvuSort1 As DataView
         Dim drvSort1 As DataRowView
-
-        Dim strCsvBar As String   '     2009/04/03 ###
-        Dim dblbar As Double      '     2009/04/03 ###
 
         '--------------------------------------------------------------------------------
         ' ORDER BY TENPO , BUMON , SYOHN , DENP , GYO
@@ -2042,7 +2012,7 @@ Public Class mFrmSK2146
 
                 ' Count of fetched source lines before duplicates are dropped; replaced further
                 ' down.
-                mdecRec_Cnt = CType(.gdtbOutTableM.Rows.Count(), Decimal)
+                mdecRec_Cnt = .gdtbOutTableM.Rows.Count
 
             End With
             .CntFP.mcntFPintPbar(1) = 3
@@ -2075,7 +2045,7 @@ Public Class mFrmSK2146
 
             ' Recounted after duplicates were dropped; this count, not the fetched one, decides in
             ' gFrmプリント範囲_Out whether any output follows.
-            mdecRec_Cnt = CType(gdtbMain.Rows.Count(), Decimal)
+            mdecRec_Cnt = gdtbMain.Rows.Count
 
             ' With no rows, message 15 is shown and focus goes to the store box if it is enabled,
             ' otherwise to the date box.
