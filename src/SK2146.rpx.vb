@@ -19,7 +19,7 @@ Public Class RptSK2146_Out
     ''' This counter drives the alternate row shading. DataInitialize and both group footers reset
     ''' it to 0.
     ''' </summary>
-    Private i As Integer = 1
+    Private mintShadeCnt As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
@@ -344,7 +344,7 @@ Public Class RptSK2146_Out
     '****************************************
     ' DataInitialize 開始時処理　（イベント）　
     '****************************************
-    Private Sub RptMt0713_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
+    Private Sub RptSK2146_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
 
         '****************************************
         ' 検索条件の設定
@@ -406,7 +406,7 @@ Public Class RptSK2146_Out
         Me.Fields.Add("T_RITU")
 
         ' The counter starts at 0 so that the first detail row of the report is shaded.
-        i = 0
+        mintShadeCnt = 0
 
         mintPage = 0
         mintGyo = 0
@@ -427,13 +427,13 @@ Public Class RptSK2146_Out
     '****************************************
     ' FetchData イベント処理
     '****************************************
-    Private Sub RptMt0713_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK2146_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' Rows.Find takes an array of key values, and here it holds the single store code.
         Dim keyM(0) As Object
         Dim key(0) As Object
         Dim idx As Integer = 0
-        Dim dblReturnOUT As Integer
+        Dim intRitu As Integer
 
         '*****************************************
         ' データ終了判定
@@ -513,14 +513,14 @@ Public Class RptSK2146_Out
             ' also gives 0 here rather than 100, so a row with no cost recorded does not show a
             ' full margin.
             If CDec(vdr("DKEI")) = 0 Or CDec(vdr("URKEI")) = 0 Then
-                dblReturnOUT = 0
+                intRitu = 0
             Else
                 ' The margin rate is sales minus cost over sales, times 100. Assigning the Decimal
                 ' result to an Integer rounds it, so sales 3,000 and cost 1,985 give 1,015 / 3,000
                 ' × 100 = 33.83, printed as 34. Sales 12,000 and cost 8,400 give exactly 30.
-                dblReturnOUT = ((CDec(vdr("URKEI")) - CDec(vdr("DKEI"))) / CDec(vdr("URKEI"))) * 100
+                intRitu = ((CDec(vdr("URKEI")) - CDec(vdr("DKEI"))) / CDec(vdr("URKEI"))) * 100
             End If
-            Me.Fields("RITU").Value = Format(CInt(dblReturnOUT), "#0")
+            Me.Fields("RITU").Value = Format(CInt(intRitu), "#0")
             ' The date is converted with CInt and formatted with "#". Leading zeros are dropped
             ' and a 0 date prints blank.
             Me.Fields("DATE").Value = Format(CInt(vdr("DATE")), "#")
@@ -544,12 +544,12 @@ Public Class RptSK2146_Out
         Detail.AddBookmark("(店舗：" & lblTenpo.Text & ")" & lbltenponm.Text & "\(部門：" & lblBUMON.Text & ")" & lblBUMONNM.Text)
         ' Even counter values are shaded and odd ones are not. A group's rows therefore alternate
         ' shaded, plain, shaded, starting after each reset to 0.
-        If i Mod 2 = 0 Then
+        If mintShadeCnt Mod 2 = 0 Then
             Detail.BackColor = Color.Gainsboro
         Else
             Detail.BackColor = Nothing
         End If
-        i += 1
+        mintShadeCnt += 1
     End Sub
 
 
@@ -868,35 +868,35 @@ Public Class RptSK2146_Out
         ' 3,200) / 4,000 × 100 = 20, not the average of 50 and 10. The same zero checks and
         ' rounding as the detail rows apply.
         If CDec(B_txtKOSU.Value) > 0 Then
-            Dim dblReturnOUT As Integer
+            Dim intRitu As Integer
 
             If CDec(B_txtDKEI.Value) = 0 Or CDec(B_txtURKEI.Value) = 0 Then
-                dblReturnOUT = 0
+                intRitu = 0
             Else
-                dblReturnOUT = ((CDec(B_txtURKEI.Value) - CDec(B_txtDKEI.Value)) / CDec(B_txtURKEI.Value)) * 100
+                intRitu = ((CDec(B_txtURKEI.Value) - CDec(B_txtDKEI.Value)) / CDec(B_txtURKEI.Value)) * 100
             End If
-            B_txtRITU.Text = Format(CInt(dblReturnOUT), "#0")
+            B_txtRITU.Text = Format(CInt(intRitu), "#0")
         End If
         ' The shading counter is reset at the end of each department. The next department's first
         ' detail row is therefore shaded, whatever the previous department's row count.
-        i = 0
+        mintShadeCnt = 0
     End Sub
 
     Private Sub GrpFTENPO_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrpFTENPO.Format
         ' The store rate is computed from store totals, in the same way as the department rate.
         If CDec(T_txtKOSU.Value) > 0 Then
-            Dim dblReturnOUT As Integer
+            Dim intRitu As Integer
 
             If CDec(T_txtDKEI.Value) = 0 Or CDec(T_txtURKEI.Value) = 0 Then
-                dblReturnOUT = 0
+                intRitu = 0
             Else
-                dblReturnOUT = ((CDec(T_txtURKEI.Value) - CDec(T_txtDKEI.Value)) / CDec(T_txtURKEI.Value)) * 100
+                intRitu = ((CDec(T_txtURKEI.Value) - CDec(T_txtDKEI.Value)) / CDec(T_txtURKEI.Value)) * 100
             End If
-            T_txtRITU.Text = Format(CInt(dblReturnOUT), "#0")
+            T_txtRITU.Text = Format(CInt(intRitu), "#0")
         End If
         ' The shading counter is also reset at the end of each store, for the same reason as the
         ' department footer.
-        i = 0
+        mintShadeCnt = 0
     End Sub
 
 End Class

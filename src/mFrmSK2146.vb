@@ -1506,13 +1506,13 @@ Public Class mFrmSK2146
 
     Private Sub subMain_Insert()
 
-        Dim lngESDATE As Integer    '販売開始日
+        Dim intESDATE As Integer    '販売開始日
         Dim datFrom As Date         '検索開始日
         Dim datHS As Date           '販売開始日日付
 
         ' Reads slot 0 of gobjSyohn as the lookup in subRowData_Syori left it, so this must run
         ' straight after that lookup and before any other product query.
-        lngESDATE = gobjSyohn.mudtSYOHN(0).mintESDATE
+        intESDATE = gobjSyohn.mudtSYOHN(0).mintESDATE
         ' The first date box must hold text that converts to a Date; it is the same single day
         ' fetched in subプリント実行処理.
         datFrom = gFrmプリント範囲.txt日付From.Text
@@ -1542,7 +1542,7 @@ Public Class mFrmSK2146
         NewRow.Item("UKEI") = gItemData.decUKei   '上代
         NewRow.Item("URKEI") = gItemData.decURKei '売上額
         '在庫日数
-        If lngESDATE = 0 Then
+        If intESDATE = 0 Then
             ' 0 covers both a product with no start date and one the lookup in subRowData_Syori
             ' did not find, since that path sets mintESDATE to 0.
             NewRow.Item("DATE") = 0
@@ -1550,7 +1550,7 @@ Public Class mFrmSK2146
             ' mintESDATE is an 8-digit yyyymmdd number. The numeric format inserts the slashes
             ' literally and the text is then converted to a Date, so a value that is not a real
             ' date throws here.
-            datHS = CType(Format(lngESDATE, "0000/00/00"), Date)
+            datHS = CType(Format(intESDATE, "0000/00/00"), Date)
             ' Days from sale start to the chosen day; a start 10 days before it gives 10, a start
             ' after it gives a negative count.
             NewRow.Item("DATE") = DateDiff(DateInterval.Day, datHS, datFrom)
@@ -1640,7 +1640,7 @@ Public Class mFrmSK2146
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)  '表示
-                            Rtn = subPDFFile_Out()                        '　PDFファイル出力
+                            Rtn = fncPDFFile_Out()                        '　PDFファイル出力
                             ' The report form opens for PDF output only when a file was chosen and
                             ' status is 0.
                             If Rtn = 0 Then
@@ -1868,7 +1868,7 @@ Public Class mFrmSK2146
     ''' Reuses the common CSV file dialog to pick a PDF file and returns its status; 0 means a file
     ''' was chosen.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"   '001 2008/12/09
@@ -1913,7 +1913,7 @@ Public Class mFrmSK2146
             End With
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)  '表示
         End If
-        subPDFFile_Out = intStatus
+        fncPDFFile_Out = intStatus
     End Function
 
     ''' <summary>
