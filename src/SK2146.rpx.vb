@@ -431,8 +431,6 @@ Public Class RptSK2146_Out
 
         ' Rows.Find takes an array of key values, and here it holds the single store code.
         Dim keyM(0) As Object
-        Dim key(0) As Object
-        Dim idx As Integer = 0
         Dim intRitu As Integer
 
         '*****************************************
@@ -520,7 +518,7 @@ Public Class RptSK2146_Out
                 ' × 100 = 33.83, printed as 34. Sales 12,000 and cost 8,400 give exactly 30.
                 intRitu = ((CDec(vdr("URKEI")) - CDec(vdr("DKEI"))) / CDec(vdr("URKEI"))) * 100
             End If
-            Me.Fields("RITU").Value = Format(CInt(intRitu), "#0")
+            Me.Fields("RITU").Value = Format(intRitu, "#0")
             ' The date is converted with CInt and formatted with "#". Leading zeros are dropped
             ' and a 0 date prints blank.
             Me.Fields("DATE").Value = Format(CInt(vdr("DATE")), "#")
@@ -875,7 +873,7 @@ Public Class RptSK2146_Out
             Else
                 intRitu = ((CDec(B_txtURKEI.Value) - CDec(B_txtDKEI.Value)) / CDec(B_txtURKEI.Value)) * 100
             End If
-            B_txtRITU.Text = Format(CInt(intRitu), "#0")
+            B_txtRITU.Text = Format(intRitu, "#0")
         End If
         ' The shading counter is reset at the end of each department. The next department's first
         ' detail row is therefore shaded, whatever the previous department's row count.
@@ -892,7 +890,7 @@ Public Class RptSK2146_Out
             Else
                 intRitu = ((CDec(T_txtURKEI.Value) - CDec(T_txtDKEI.Value)) / CDec(T_txtURKEI.Value)) * 100
             End If
-            T_txtRITU.Text = Format(CInt(intRitu), "#0")
+            T_txtRITU.Text = Format(intRitu, "#0")
         End If
         ' The shading counter is also reset at the end of each store, for the same reason as the
         ' department footer.
