@@ -256,7 +256,7 @@ Namespace Frmプリント範囲
                     Dim lbl As New Label
                     lbl.AutoSize = False
                     lbl.TextAlign = ContentAlignment.MiddleRight
-                    lbl.Text = (.mstrName).Trim(" "c, "　"c)
+                    lbl.Text = .mstrName.Trim(" "c, "　"c)
                     lbl.Bounds = New Rectangle(.mintPosX - 200, .mintPosY, 192, 26)
                     Me.Controls.Add(lbl)
                     subTxt_Add(mtxtFrom(i), .mintPosX, .mintPosY, intW, .mintIndex * 2, .mintTabStop = 1)
@@ -298,7 +298,7 @@ Namespace Frmプリント範囲
             Dim j As Integer
             If udt.mintFlag <> 1 Then Exit Sub
             Dim gbx As New GroupBox
-            gbx.Text = (udt.mstrGbxNm).Trim(" "c, "　"c)
+            gbx.Text = udt.mstrGbxNm.Trim(" "c, "　"c)
             gbx.Bounds = New Rectangle(udt.mintLocationX, udt.mintLocationY, udt.mintSizeWidth, udt.mintSizeHeight)
             gbx.TabIndex = intTab
             For j = 1 To 6
@@ -350,7 +350,7 @@ Namespace Frmプリント範囲
         ''' <summary>The focused item's guide text goes to the panel's message line.</summary>
         Private Sub subTxt_Enter(ByVal sender As Object, ByVal e As EventArgs)
             Dim i As Integer = CInt(CType(sender, Control).Tag)
-            CntFP.mcntFPstrMsg = (gudt項目Data(i).mstrMemo1).Trim(" "c, "　"c)
+            CntFP.mcntFPstrMsg = gudt項目Data(i).mstrMemo1.Trim(" "c, "　"c)
             CntFP.cntsubFP_Disp(5)
         End Sub
 
