@@ -4,7 +4,7 @@ Imports System.IO
 Public Class CommDBTests
 
     <Fact>
-    Public Sub Settings_missing_or_bad_gives_False()
+    Public Sub MissingOrBadSettingsGiveFalse()
         Dim strDir = Path.Combine(Path.GetTempPath(), "sk2146t_" & Guid.NewGuid().ToString("N"))
         Assert.False(New clsCommDB.mclsCommDB With {.mstrPATH = strDir}.pfc共通開始())
         Directory.CreateDirectory(Path.Combine(strDir, "INI"))
@@ -13,7 +13,7 @@ Public Class CommDBTests
     End Sub
 
     <Fact>
-    Public Sub Wrong_password_gives_False_missing_message_gives_False()
+    Public Sub WrongPasswordGivesFalse_MissingMessageGivesFalse()
         Dim c As New clsCommDB.mclsCommDB
         c.Xml初期設定.Xmlオラクル = "Host=localhost;Port=5432;Database=nnsmate;Username=nns;Password=wrong"
         Assert.False(c.pfcDBOpen())
@@ -24,7 +24,7 @@ Public Class CommDBTests
     End Sub
 
     <Fact>
-    Public Sub CSV_overwrites_when_not_appending_and_fails_on_a_bad_folder()
+    Public Sub CsvOverwritesWhenNotAppending_FailsOnABadFolder()
         Dim c As New clsCommDB.mclsCommDB
         c.mstrCSV_Write_File_Name = Path.GetTempFileName()
         Assert.True(c.pfcCSV_Write_Item("SK2146", True, "店舗,名称,"))
